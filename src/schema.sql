@@ -1,0 +1,12 @@
+CREATE TABLE IF NOT EXISTS productlevel (
+  productlevelid INT PRIMARY KEY,
+  productlevelcode VARCHAR(20) NOT NULL,
+  productlevelname VARCHAR(100) NOT NULL,
+  deleted TINYINT NOT NULL DEFAULT 0,
+  mastershop TINYINT NOT NULL DEFAULT 0
+);
+CREATE TABLE IF NOT EXISTS QuestionShopLink (
+  QDDID INT NOT NULL,
+  ShopID INT NOT NULL,
+  PRIMARY KEY (QDDID, ShopID)
+);
