@@ -76,7 +76,7 @@ Public Class Questions_Question_ShopLink
                 msgResult.InnerHtml = "ต้องเลือกอยากน้อย 1 สาขา"
             End If
         Catch ex As Exception
-            msgResult.InnerHtml = ex.ToString
+            msgResult.InnerHtml = "บันทึกข้อมูลไม่สำเร็จ"
         End Try
 
     End Sub

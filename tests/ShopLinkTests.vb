@@ -1,15 +1,17 @@
-' Runs against the site and MariaDB that ../start.sh starts, on shops 901-904 and questions 9001-9002 of its own.
+' Runs against the site and MariaDB that ../start.sh starts, on shops 901-905 and questions 9001-9002 of its own.
 Public Class ShopLinkTests
     Const Url = "Question_ShopLink.aspx?QDDID=9001"
     Shared ReadOnly Client As New HttpClient With {.BaseAddress = New Uri("http://127.0.0.1:8080/")}
 
     Public Sub New()
-        Exec("DELETE FROM productlevel WHERE productlevelid BETWEEN @p0 AND @p1", 901, 904)
+        Exec("DELETE FROM productlevel WHERE productlevelid BETWEEN @p0 AND @p1", 901, 905)
         Exec("DELETE FROM QuestionShopLink WHERE QDDID IN (@p0, @p1)", 9001, 9002)
-        For Each s In {(901, 0, 0), (902, 0, 0), (903, 1, 0), (904, 0, 1)}
+        For Each s In {(901, 0, 0), (902, 0, 0), (903, 1, 0), (904, 0, 1), (905, 0, 0)}
             Exec("INSERT INTO productlevel VALUES (@p0, @p1, @p2, @p3, @p4)", s.Item1, "T" & s.Item1, "สาขา" & s.Item1, s.Item2, s.Item3)
         Next
         Exec("INSERT INTO QuestionShopLink VALUES (@p0, @p1), (@p2, @p3)", 9001, 901, 9002, 902)
+        ' Linking shop 905 fails in the database
+        Exec("CREATE OR REPLACE TRIGGER Fail905 BEFORE INSERT ON QuestionShopLink FOR EACH ROW IF NEW.ShopID = 905 THEN SIGNAL SQLSTATE '45000'; END IF")
     End Sub
 
     <Fact>
@@ -42,6 +44,13 @@ Public Class ShopLinkTests
         Dim result = Post(Client.GetStringAsync(Url).Result, False)
         Assert.Contains("ต้องเลือกอยากน้อย 1 สาขา", result)
         Assert.Equal("901", Links(9001))
+    End Sub
+
+    <Fact>
+    Public Sub SaveThatFailsInTheDatabaseSaysSoWithoutTheException()
+        Dim result = Post(Client.GetStringAsync(Url).Result, False, "905")
+        Assert.Contains("บันทึกข้อมูลไม่สำเร็จ", result)
+        Assert.DoesNotContain("MySqlException", result)
     End Sub
 
     Private Shared Function Exec(sql As String, ParamArray values() As Object) As Object
