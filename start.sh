@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 mysql -e "CREATE DATABASE IF NOT EXISTS pos; CREATE USER IF NOT EXISTS pos@localhost IDENTIFIED BY 'pos'; GRANT ALL ON pos.* TO pos@localhost"
 mysql pos < src/schema.sql
 dotnet build src/App.vbproj -nologo -v q
-pkill -f fastcgi-mono-server4 || true
+while pkill -f fastcgi-mono-server4; do sleep 1; done
 nginx -p "$PWD/" -c nginx.conf -s stop 2>/dev/null || true
 nohup fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 >/tmp/shoplink-fastcgi.log 2>&1 &
 nginx -p "$PWD/" -c nginx.conf
